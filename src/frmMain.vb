@@ -218,7 +218,7 @@ Public Class frmMain
             End If
             ' Positions come only from subtypes 2 and 3. A latitude or longitude of "0.000000" is
             ' treated as no fix and leaves the stored position and altitude unchanged.
-            If (arrSBSRecord(1) = "3" Or arrSBSRecord(1) = "2") And arrSBSRecord(14) <> "0.000000" And arrSBSRecord(15) <> "0.000000" Then
+            If (arrSBSRecord(1) = "3" Or arrSBSRecord(1) = "2") AndAlso arrSBSRecord(14) <> "0.000000" AndAlso arrSBSRecord(15) <> "0.000000" Then
                 SyncLock ModeSTable
                     myRecord("Lat") = arrSBSRecord(14)
                     myRecord("Lng") = arrSBSRecord(15)
@@ -571,7 +571,7 @@ Public Class frmMain
             Try
                 Dim totaal As String = String.Empty
                 Dim qString As String = ""
-                For Each qString In _dbl._sqlqueue
+                For Each qString In _dbl._sqlqueue.ToArray()
                     _dbl.executeNonQuery2(qString)
                     System.Threading.Thread.Sleep(2000)
                     _dbl._sqlqueue.Dequeue()
