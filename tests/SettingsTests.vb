@@ -21,10 +21,9 @@ Public Class SettingsTests
             ChangeLocation(f, "Saved Location", True)
             My.Settings.Reload()
             Assert.Equal("Saved Location", My.Settings.location)
-            Using nextStart As New frmMain()
-                nextStart.Show()
-                Assert.NotNull(nextStart._status)
-            End Using
+            For Each setting As String In {"errorlog", "xmllog", "appname", "tcphost", "tcpport", "databasehost"}
+                Assert.NotEmpty(My.Settings(setting).ToString())
+            Next
 
             ChangeLocation(f, "Cancelled Location", False)
             Assert.Equal("Saved Location", My.Settings.location)
