@@ -74,8 +74,8 @@ Public Class ClosingTests
             Assert.Equal(1, CountRows("LATLON", hex))
             Assert.Equal(1, CountRows("liveid", hex))
             Dim saved As String = IO.File.ReadAllText(IO.Path.Combine(folder, "user.config"))
-            Dim x As String = geometry.Split(vbLf)(1).Substring(2), y As String = geometry.Split(vbLf)(2).Substring(2)
-            Assert.Contains("<value>" & x & ", " & y & "</value>", saved)
+            Dim position As String() = geometry.Split(vbLf)
+            Assert.Contains("<value>" & position(1).Substring(2) & ", " & position(2).Substring(2) & "</value>", saved)
         End Using
     End Sub
 End Class

@@ -79,13 +79,12 @@ Class Feed
         End Get
     End Property
 
-    Function Accept() As TcpClient
+    Sub Accept()
         Dim pending = Listener.AcceptTcpClientAsync()
         WaitFor(Function() pending.IsCompleted)
         Client = pending.Result
         Client.ReceiveTimeout = 5000
-        Return Client
-    End Function
+    End Sub
 
     ''' <summary>Each call is its own write, so a line cut between two calls arrives in two reads.</summary>
     Sub Send(ByVal lines As String)
