@@ -30,9 +30,9 @@ Public Class frmMain
             Try
                 For Idx = 0 To ModeSTable.Rows.Count - 1
                     Drow = ModeSTable.Rows(Idx)
-                    liveid += Drow("Hex") & "|" & Drow("DateS") & "|" & Drow("Times") & "|" & Drow("Callsign") & "|" & Drow("Location") & "|" & vbNewLine
-                    latlon += Drow("Hex") & "|" & Drow("Location") & "|" & Drow("DateS") & "|" & Drow("TimeS") & "|" & Drow("Lat") & "|" & Drow("Lng") & "|" & Drow("Head") & "|" & Drow("Callsign") & "|" & Drow("Alt") & "|" & Drow("Squawk") & vbNewLine
-                    msg6 += Drow("Hex") & "|" & Drow("Location") & "|" & Drow("DateS") & "|" & Drow("TimeS") & "|" & "---" & "|" & Drow("Squawk") & "|" & Drow("Alt") & vbNewLine
+                    liveid += Drow("Hex") & "|" & Drow("DateS") & "|" & Drow("Times") & "|" & Drow("Callsign") & "|" & Drow("Location") & "|" & vbLf
+                    latlon += Drow("Hex") & "|" & Drow("Location") & "|" & Drow("DateS") & "|" & Drow("TimeS") & "|" & Drow("Lat") & "|" & Drow("Lng") & "|" & Drow("Head") & "|" & Drow("Callsign") & "|" & Drow("Alt") & "|" & Drow("Squawk") & vbLf
+                    msg6 += Drow("Hex") & "|" & Drow("Location") & "|" & Drow("DateS") & "|" & Drow("TimeS") & "|" & "---" & "|" & Drow("Squawk") & "|" & Drow("Alt") & vbLf
                 Next
                 IO.File.AppendAllText(Application.StartupPath & "\LatLon.txt", latlon)
                 Dim strSQL As String = "Load data  LOCAL infile '" & strLator & "' REPLACE Into table LATLON FIELDS TERMINATED BY '|'"
@@ -135,7 +135,7 @@ Public Class frmMain
             ModeSTable.Columns.Add("Head", GetType(String))
             ModeSTable.Columns.Add("Callsign", GetType(String))
             ModeSTable.Columns.Add("Squawk", GetType(String))
-            ModeSTable.Columns.Add("LastUpdate", GetType(String))
+            ModeSTable.Columns.Add("LastUpdate", GetType(Date))
             Me.StartPosition = FormStartPosition.CenterScreen
             ' The default placeholder location opens the settings dialog so a real location is
             ' stored before rows are tagged with it.
@@ -487,6 +487,7 @@ Public Class frmMain
 
     Private Sub mnuStartLogging_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuStartLogging.Click
         Try
+            mnuStopLogging_Click(sender, e)
             portlistener()
             _status.ShouldBeConnected = True
             'check every minute 
@@ -561,8 +562,6 @@ Public Class frmMain
             th = New Thread(AddressOf verwerkQueue)
             th.Start()
         Catch e1 As Exception
-        Finally
-            th.Abort()
         End Try
     End Sub
 
@@ -601,18 +600,20 @@ Public Class frmMain
         Try
             ' The files are built from a copy, so rows added by the feed while the strings are
             ' assembled do not change the rows being iterated.
-            Dtables = ModeSTable.Copy
+            SyncLock ModeSTable
+                Dtables = ModeSTable.Copy
+            End SyncLock
             For Idx = 0 To Dtables.Rows.Count - 1
                 Drow = Dtables.Rows(Idx)
                 ' Each line carries a trailing "|" before the newline, so a row with Hex A and
                 ' Callsign B becomes "A|DateS|TimeS|B|Location|" with an empty last field.
-                liveid += Drow("Hex") & "|" & Drow("DateS") & "|" & Drow("Times") & "|" & Drow("Callsign") & "|" & Drow("Location") & "|" & vbNewLine
+                liveid += Drow("Hex") & "|" & Drow("DateS") & "|" & Drow("Times") & "|" & Drow("Callsign") & "|" & Drow("Location") & "|" & vbLf
                 ' Rows still at zero coordinates are left out of LATLON only. liveid and status
                 ' receive every row.
                 If Drow("Lat") <> "0.000000" And Drow("Lng") <> "0.000000" Then
-                    latlon += Drow("Hex") & "|" & Drow("Location") & "|" & Drow("DateS") & "|" & Drow("TimeS") & "|" & Drow("Lat") & "|" & Drow("Lng") & "|" & Drow("Head") & "|" & Drow("Callsign") & "|" & Drow("Alt") & "|" & Drow("Squawk") & vbNewLine
+                    latlon += Drow("Hex") & "|" & Drow("Location") & "|" & Drow("DateS") & "|" & Drow("TimeS") & "|" & Drow("Lat") & "|" & Drow("Lng") & "|" & Drow("Head") & "|" & Drow("Callsign") & "|" & Drow("Alt") & "|" & Drow("Squawk") & vbLf
                 End If
-                msg6 += Drow("Hex") & "|" & Drow("Location") & "|" & Drow("DateS") & "|" & Drow("TimeS") & "|" & "---" & "|" & Drow("Squawk") & "|" & Drow("Alt") & vbNewLine
+                msg6 += Drow("Hex") & "|" & Drow("Location") & "|" & Drow("DateS") & "|" & Drow("TimeS") & "|" & "---" & "|" & Drow("Squawk") & "|" & Drow("Alt") & vbLf
             Next Idx
             Dtables.Clear()
             ' AppendAllText adds to any file still on disk. If an earlier run threw before the
@@ -642,7 +643,6 @@ Public Class frmMain
                 StateDatabase.Text = "Last insert failed! " & TimeOfDay
             End If
             System.IO.File.Delete(Application.StartupPath & "\LatLon.txt")
-            StateDatabase.BackColor = Color.Yellow
             System.IO.File.Delete(Application.StartupPath & "\LiveID.txt")
             System.IO.File.Delete(Application.StartupPath & "\MSG6.txt")
         Catch ex As Exception

@@ -11,18 +11,24 @@ Public Class DatabaseTests
     Public Sub Each_minute_writes_the_aircraft_heard_to_the_three_tables_and_drops_the_old_ones()
         Dim heard As String = NewHex()
         Dim old As String = NewHex()
+        Dim lastYear As String = NewHex()
         Using f As frmMain = StartForm(0)
             Hear(f, heard)
             Hear(f, old)
-            CType(GetField(f, "ModeSTable"), DataTable).Rows.Find(old)("LastUpdate") = Now.AddMinutes(-21)
+            Hear(f, lastYear)
+            Dim aircraft As DataTable = GetField(f, "ModeSTable")
+            aircraft.Rows.Find(old)("LastUpdate") = Now.AddMinutes(-21)
+            ' Older by a year, though its text sorts after today's.
+            aircraft.Rows.Find(lastYear)("LastUpdate") = New Date(Now.Year - 1, 12, 31, 23, 59, 59)
 
             For minute As Integer = 1 To 2
                 CallPrivate(f, "Timer4_Tick", EventArgs.Empty)
                 Assert.StartsWith("Last insert: ", f.StateDatabase.Text)
                 For Each table As String In {"LATLON", "liveid", "status"}
                     Assert.Equal(1, CountRows(table, heard))
-                    Assert.Equal(0, CountRows(table, old))
+                    Assert.Equal(0, CountRows(table, old) + CountRows(table, lastYear))
                 Next
+                Assert.Equal(1, CountRows("LATLON", heard, " AND Squawk = '---'"))
             Next
         End Using
     End Sub
@@ -40,11 +46,11 @@ Public Class DatabaseTests
             Assert.Equal(2, dbl._sqlqueue.Count)
 
             ' The kept statements load LatLon.txt and MSG6.txt, which are on disk again by then.
-            IO.File.WriteAllText(Application.StartupPath & "\LatLon.txt", hex & "|Test Location|2026/12/15|12:00:00.000|52.30800|4.76400|---|KLM1234|35000|---" & vbNewLine)
-            IO.File.WriteAllText(Application.StartupPath & "\MSG6.txt", hex & "|Test Location|2026/12/15|12:00:00.000|---|---|35000" & vbNewLine)
+            IO.File.WriteAllText(Application.StartupPath & "\LatLon.txt", hex & "|Test Location|2026/12/15|12:00:00.000|52.30800|4.76400|---|KLM1234|35000|---" & vbLf)
+            IO.File.WriteAllText(Application.StartupPath & "\MSG6.txt", hex & "|Test Location|2026/12/15|12:00:00.000|---|---|35000" & vbLf)
             My.Settings.databasehost = "localhost"
-            f.verwerkQueue()
-            Assert.Equal(0, dbl._sqlqueue.Count)
+            CallPrivate(f, "Timer3_Tick", EventArgs.Empty)
+            Assert.True(WaitFor(Function() dbl._sqlqueue.Count = 0))
             Assert.Equal(1, CountRows("LATLON", hex))
             Assert.Equal(1, CountRows("status", hex))
             IO.File.Delete(Application.StartupPath & "\LatLon.txt")

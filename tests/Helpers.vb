@@ -52,10 +52,10 @@ Module Helpers
         Return client.GetStream().Read(New Byte(0) {}, 0, 1) = 0
     End Function
 
-    Function CountRows(ByVal table As String, ByVal hex As String) As Integer
+    Function CountRows(ByVal table As String, ByVal hex As String, Optional ByVal andWhere As String = "") As Integer
         Using conn As New MySqlConnection("Server=localhost;Database=modeslogger;Uid=modeslogger;Pwd=modeslogger")
             conn.Open()
-            Using cmd As New MySqlCommand("SELECT COUNT(*) FROM " & table & " WHERE Hex = @hex", conn)
+            Using cmd As New MySqlCommand("SELECT COUNT(*) FROM " & table & " WHERE Hex = @hex" & andWhere, conn)
                 cmd.Parameters.AddWithValue("@hex", hex)
                 Return CInt(cmd.ExecuteScalar())
             End Using
