@@ -28,7 +28,7 @@ Public Class DatabaseTests
                     Assert.Equal(1, CountRows(table, heard))
                     Assert.Equal(0, CountRows(table, old) + CountRows(table, lastYear))
                 Next
-                Assert.Equal(1, CountRows("LATLON", heard, " AND Squawk = '---'"))
+                Assert.Equal(1, CountRows("LATLON", heard, "---"))
             Next
         End Using
     End Sub

@@ -52,11 +52,12 @@ Module Helpers
         Return client.GetStream().Read(New Byte(0) {}, 0, 1) = 0
     End Function
 
-    Function CountRows(ByVal table As String, ByVal hex As String, Optional ByVal andWhere As String = "") As Integer
+    Function CountRows(ByVal table As String, ByVal hex As String, Optional ByVal squawk As String = Nothing) As Integer
         Using conn As New MySqlConnection("Server=localhost;Database=modeslogger;Uid=modeslogger;Pwd=modeslogger")
             conn.Open()
-            Using cmd As New MySqlCommand("SELECT COUNT(*) FROM " & table & " WHERE Hex = @hex" & andWhere, conn)
+            Using cmd As New MySqlCommand("SELECT COUNT(*) FROM " & table & " WHERE Hex = @hex" & If(squawk Is Nothing, "", " AND Squawk = @squawk"), conn)
                 cmd.Parameters.AddWithValue("@hex", hex)
+                cmd.Parameters.AddWithValue("@squawk", squawk)
                 Return CInt(cmd.ExecuteScalar())
             End Using
         End Using
