@@ -1,7 +1,7 @@
 Imports System.Runtime.InteropServices
 
 ''' <summary>
-''' Job 8: closing the window. exitApplication ends the process, so the program runs in a process of
+''' Closing the window. exitApplication ends the process, so the program runs in a process of
 ''' its own, with its user.config in a folder of its own.
 ''' </summary>
 Public Class ClosingTests

@@ -1,6 +1,6 @@
 Imports System.Data
 
-''' <summary>Jobs 4 and 9: the minute's write to MariaDB, and the queue while the database is down.</summary>
+''' <summary>The minute's write to MariaDB, and the queue while the database is down.</summary>
 Public Class DatabaseTests
     Private Sub Hear(ByVal f As frmMain, ByVal hex As String)
         f.DataArrivedFromPort(Nothing, New SocketEventArgs("MSG,1,1,1," & hex & ",1,2026/12/15,12:00:00.000,2026/12/15,12:00:00.000,KLM1234,,,,,,,,0,0,0,0"))

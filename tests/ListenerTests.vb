@@ -1,6 +1,6 @@
 Imports System.Data
 
-''' <summary>Jobs 3, 5 and 6: Start logging, the connection watch and Stop logging, on a feed on loopback.</summary>
+''' <summary>Start logging, the connection watch and Stop logging, on a feed on loopback.</summary>
 Public Class ListenerTests
     Private Function StartLogging(ByVal feed As Feed) As frmMain
         Dim f As frmMain = StartForm(feed.Port)

@@ -1,4 +1,4 @@
-''' <summary>Job 2: File > Settings.</summary>
+''' <summary>File > Settings.</summary>
 Public Class SettingsTests
     ''' <summary>Opens File > Settings, changes the location in the dialog's grid and presses a button.</summary>
     Private Sub ChangeLocation(ByVal f As frmMain, ByVal location As String, ByVal ok As Boolean)

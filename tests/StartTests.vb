@@ -1,4 +1,4 @@
-''' <summary>Job 1: the start.</summary>
+''' <summary>The start.</summary>
 Public Class StartTests
     <Fact>
     Public Sub Start_opens_the_main_window_and_logs_at_once_with_connectatstartup()

@@ -1,4 +1,4 @@
-''' <summary>Job 7: the SystemTray button.</summary>
+''' <summary>The SystemTray button.</summary>
 Public Class TrayTests
     <Fact>
     Public Sub SystemTray_saves_the_location_hides_the_window_and_shows_the_tray_icon()
