@@ -3,10 +3,10 @@ Imports System.Configuration
 Imports System.threading
 
 Public Class frmMain
-    Private list As New cPortListener()
+    Private listener As New cPortListener()
     Private _dbl As cDatabaseLayer = Nothing
     Public _status As cStatus = Nothing
-    Private _dbmonitor As System.Threading.Timer = Nothing
+    Private _portmonitor As System.Threading.Timer = Nothing
     Private _longtermreconnector As System.Threading.Timer = Nothing
     Private ModeSTable As DataTable = New DataTable()
     Private DataErrorCounter As Integer
@@ -22,9 +22,9 @@ Public Class frmMain
             Dim latlon As String
             Dim liveid As String
             Dim msg6 As String
-            Dim strLator As String = Application.StartupPath & "\LatLon.txt"
-            Dim strLivor As String = Application.StartupPath & "\LiveID.txt"
-            Dim msg6or As String = Application.StartupPath & "\MSG6.txt"
+            Dim strLatLonFile As String = Application.StartupPath & "\LatLon.txt"
+            Dim strLiveIDFile As String = Application.StartupPath & "\LiveID.txt"
+            Dim strMSG6File As String = Application.StartupPath & "\MSG6.txt"
             Dim Idx As Integer
             Dim Drow As DataRow
             Try
@@ -35,19 +35,19 @@ Public Class frmMain
                     msg6 += Drow("Hex") & "|" & Drow("Location") & "|" & Drow("DateS") & "|" & Drow("TimeS") & "|" & "---" & "|" & Drow("Squawk") & "|" & Drow("Alt") & vbLf
                 Next
                 IO.File.AppendAllText(Application.StartupPath & "\LatLon.txt", latlon)
-                Dim strSQL As String = "Load data  LOCAL infile '" & strLator & "' REPLACE Into table LATLON FIELDS TERMINATED BY '|'"
+                Dim strSQL As String = "Load data  LOCAL infile '" & strLatLonFile & "' REPLACE Into table LATLON FIELDS TERMINATED BY '|'"
                 strSQL = Replace(strSQL, "\", "/")
                 _dbl.executeNonQuery2(strSQL)
                 IO.File.Delete(Application.StartupPath & "\LatLon.txt")
                 System.Threading.Thread.Sleep(1500)
                 IO.File.AppendAllText(Application.StartupPath & "\LiveID.txt", liveid)
-                Dim strSQL2 As String = "Load data  LOCAL infile '" & strLivor & "' REPLACE Into table liveid FIELDS TERMINATED BY '|'"
+                Dim strSQL2 As String = "Load data  LOCAL infile '" & strLiveIDFile & "' REPLACE Into table liveid FIELDS TERMINATED BY '|'"
                 strSQL2 = Replace(strSQL2, "\", "/")
                 _dbl.executeNonQuery2(strSQL2)
                 IO.File.Delete(Application.StartupPath & "\LiveID.txt")
                 System.Threading.Thread.Sleep(1500)
                 IO.File.AppendAllText(Application.StartupPath & "\MSG6.txt", msg6)
-                Dim strSQL3 As String = "Load data  LOCAL infile '" & msg6or & "' REPLACE Into table status FIELDS TERMINATED BY '|'"
+                Dim strSQL3 As String = "Load data  LOCAL infile '" & strMSG6File & "' REPLACE Into table status FIELDS TERMINATED BY '|'"
                 strSQL3 = Replace(strSQL3, "\", "/")
                 _dbl.executeNonQuery2(strSQL3)
                 IO.File.Delete(Application.StartupPath & "\MSG6.txt")
@@ -65,9 +65,9 @@ Public Class frmMain
         exitApplication()
     End Sub
 
-    Private Sub Form1_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
-        Dim kaas As System.Windows.Forms.FormWindowState
-        kaas = Me.WindowState
+    Private Sub frmMain_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
+        Dim state As System.Windows.Forms.FormWindowState
+        state = Me.WindowState
     End Sub
 
     Private Sub frmMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
@@ -396,18 +396,18 @@ Public Class frmMain
     ''' </summary>
     Public Sub portlistener()
         Try
-            list = New cPortListener()
-            AddHandler list.evtDataArrived, AddressOf DataArrivedFromPort
-            AddHandler list.evtConnected, AddressOf ConnectedToPort
-            AddHandler list.evtDisconnected, AddressOf DisconnectedFromPort
-            list.startListening(My.Settings.tcphost.ToString, My.Settings.tcpport.ToString)
+            listener = New cPortListener()
+            AddHandler listener.evtDataArrived, AddressOf DataArrivedFromPort
+            AddHandler listener.evtConnected, AddressOf ConnectedToPort
+            AddHandler listener.evtDisconnected, AddressOf DisconnectedFromPort
+            listener.startListening(My.Settings.tcphost.ToString, My.Settings.tcpport.ToString)
         Catch ex As Exception
 
         End Try
     End Sub
     Public Sub stopPortListener()
         Try
-            list.stopListening()
+            listener.stopListening()
         Catch ex As Exception
 
         End Try
@@ -450,7 +450,7 @@ Public Class frmMain
     ''' </summary>
     Public Sub checkPort()
         Try
-            If Not list.isConnected() Then
+            If Not listener.isConnected() Then
                 disableLed()
             End If
             If statPortConnection.Text = "Hardware disconnected" Then
@@ -469,7 +469,7 @@ Public Class frmMain
     ''' The listener is stopped before a new one starts, so the old connection is closed before
     ''' reconnecting.
     ''' </summary>
-    Public Sub dbtimer_disconnect_connect_callback(ByVal state As Object)
+    Public Sub porttimer_disconnect_connect_callback(ByVal state As Object)
         Try
             stopPortListener()
             portlistener()
@@ -480,7 +480,7 @@ Public Class frmMain
 
     End Sub
 
-    Public Sub dbtimer_callback(ByVal state As Object)
+    Public Sub porttimer_callback(ByVal state As Object)
         checkPort()
     End Sub
 
@@ -491,9 +491,9 @@ Public Class frmMain
             portlistener()
             _status.ShouldBeConnected = True
             'check every minute 
-            _dbmonitor = New System.Threading.Timer(New System.Threading.TimerCallback(AddressOf dbtimer_callback), Nothing, 60000, 60000)
+            _portmonitor = New System.Threading.Timer(New System.Threading.TimerCallback(AddressOf porttimer_callback), Nothing, 60000, 60000)
             ' 28800000 ms = 8 × 3600 × 1000, which is 8 hours between forced reconnects.
-            _longtermreconnector = New System.Threading.Timer(New System.Threading.TimerCallback(AddressOf dbtimer_disconnect_connect_callback), Nothing, 28800000, 28800000)
+            _longtermreconnector = New System.Threading.Timer(New System.Threading.TimerCallback(AddressOf porttimer_disconnect_connect_callback), Nothing, 28800000, 28800000)
             'check every 8  hours
         Catch ex As Exception
 
@@ -512,7 +512,7 @@ Public Class frmMain
 
         End Try
         Try
-            _dbmonitor.Dispose()
+            _portmonitor.Dispose()
         Catch ex As Exception
 
         End Try
@@ -594,9 +594,9 @@ Public Class frmMain
         Dim liveid As String
         Dim latlon As String
         Dim msg6 As String
-        Dim strLator As String = Application.StartupPath & "\LatLon.txt"
-        Dim strLivor As String = Application.StartupPath & "\LiveID.txt"
-        Dim msg6or As String = Application.StartupPath & "\MSG6.txt"
+        Dim strLatLonFile As String = Application.StartupPath & "\LatLon.txt"
+        Dim strLiveIDFile As String = Application.StartupPath & "\LiveID.txt"
+        Dim strMSG6File As String = Application.StartupPath & "\MSG6.txt"
         Try
             ' The files are built from a copy, so rows added by the feed while the strings are
             ' assembled do not change the rows being iterated.
@@ -624,9 +624,9 @@ Public Class frmMain
 
             ' REPLACE makes a row whose key is already in the table overwrite it instead of being
             ' rejected. The '|' terminator must match the separator used to build each line.
-            Dim strSQL As String = "Load data  LOCAL infile '" & strLator & "' REPLACE Into table LATLON FIELDS TERMINATED BY '|'"
-            Dim strSQL2 As String = "Load data  LOCAL infile '" & strLivor & "' REPLACE Into table liveid FIELDS TERMINATED BY '|'"
-            Dim strSQL3 As String = "Load data  LOCAL infile '" & msg6or & "' REPLACE Into table status FIELDS TERMINATED BY '|'"
+            Dim strSQL As String = "Load data  LOCAL infile '" & strLatLonFile & "' REPLACE Into table LATLON FIELDS TERMINATED BY '|'"
+            Dim strSQL2 As String = "Load data  LOCAL infile '" & strLiveIDFile & "' REPLACE Into table liveid FIELDS TERMINATED BY '|'"
+            Dim strSQL3 As String = "Load data  LOCAL infile '" & strMSG6File & "' REPLACE Into table status FIELDS TERMINATED BY '|'"
             ' MySQL treats a backslash in a string literal as an escape, so the Windows path is
             ' passed with forward slashes.
             strSQL = Replace(strSQL, "\", "/")

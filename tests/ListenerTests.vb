@@ -39,7 +39,7 @@ Public Class ListenerTests
             Assert.True(WaitFor(Function() f.statPortConnection.Text = "Hardware connected"))
 
             Dim renewed = feed.Client
-            f.dbtimer_disconnect_connect_callback(Nothing)
+            f.porttimer_disconnect_connect_callback(Nothing)
             Assert.True(IsClosed(renewed))
             feed.Accept()
             Assert.True(WaitFor(Function() f.statPortConnection.Text = "Hardware connected"))
