@@ -163,7 +163,7 @@ Public Class frmMain
         Dim result As String
         Dim Str() As String
         Try
-            result = e.msg.ToString()
+            result = e.msg
             Str = result.Split(",")
             result = result.Replace(vbCr, "")
             ' And binds tighter than Or, so AIR and ID lines pass with any subtype, while MSG
@@ -269,8 +269,7 @@ Public Class frmMain
     ''' </summary>
     Public Sub IDandAirMessage(ByVal arrSBSRecord() As String)
         Try
-            Dim nn As DateTime = Now
-            Dim today1 As Date = nn.ToString
+            Dim today1 As Date = Now.ToString
             Dim myRecord As DataRow = ModeSTable.Rows.Find(arrSBSRecord(4))
             SyncLock ModeSTable
                 If Not myRecord Is Nothing Then
@@ -287,10 +286,9 @@ Public Class frmMain
 
     Public Sub IDandAirMessage1(ByVal arrSBSRecord() As String)
         Try
-            Dim nn As DateTime = Now
             Dim today1 As Date
             Dim myRecord As DataRow
-            today1 = nn.ToString
+            today1 = Now.ToString
             myRecord = ModeSTable.Rows.Find(arrSBSRecord(4))
             SyncLock ModeSTable
                 If myRecord Is Nothing Then
@@ -311,8 +309,7 @@ Public Class frmMain
     ''' </summary>
     Public Sub LonLatMessage(ByVal arrSBSRecord() As String)
         Try
-            Dim nn As DateTime = Now
-            Dim today1 As Date = nn.ToString
+            Dim today1 As Date = Now.ToString
             Dim myRecord As DataRow = ModeSTable.Rows.Find(arrSBSRecord(4))
             SyncLock ModeSTable
                 If Not myRecord Is Nothing Then
@@ -336,8 +333,7 @@ Public Class frmMain
     ''' </summary>
     Public Sub AltandHexMessage(ByVal arrSBSRecord() As String)
         Try
-            Dim nn As DateTime = Now
-            Dim today1 As Date = nn.ToString
+            Dim today1 As Date = Now.ToString
             Dim myRecord As DataRow = ModeSTable.Rows.Find(arrSBSRecord(4))
             SyncLock ModeSTable
                 If Not myRecord Is Nothing Then
@@ -358,8 +354,7 @@ Public Class frmMain
 
     Public Sub AltMessage(ByVal arrSBSRecord() As String)
         Try
-            Dim nn As DateTime = Now
-            Dim today1 As Date = nn.ToString
+            Dim today1 As Date = Now.ToString
             Dim myRecord As DataRow = ModeSTable.Rows.Find(arrSBSRecord(4))
             SyncLock ModeSTable
                 If Not myRecord Is Nothing Then
@@ -400,7 +395,7 @@ Public Class frmMain
             AddHandler listener.evtDataArrived, AddressOf DataArrivedFromPort
             AddHandler listener.evtConnected, AddressOf ConnectedToPort
             AddHandler listener.evtDisconnected, AddressOf DisconnectedFromPort
-            listener.startListening(My.Settings.tcphost.ToString, My.Settings.tcpport.ToString)
+            listener.startListening(My.Settings.tcphost, My.Settings.tcpport)
         Catch ex As Exception
 
         End Try
@@ -568,7 +563,6 @@ Public Class frmMain
     Public Sub verwerkQueue()
         If _dbl._sqlqueue.Count > 0 Then
             Try
-                Dim totaal As String = String.Empty
                 Dim qString As String = ""
                 For Each qString In _dbl._sqlqueue.ToArray()
                     _dbl.executeNonQuery2(qString)
@@ -654,8 +648,7 @@ Public Class frmMain
     ''' 14:10.
     ''' </summary>
     Public Sub VerwijderOudeHexCode()
-        Dim nn As DateTime = Now
-        Dim today1 As Date = nn.ToString
+        Dim today1 As Date = Now.ToString
         Dim time1 As Date = today1.AddMinutes(-20).ToString
         Dim myRecord As DataRow
         'Expression to retrieve those rows, having a LastUpdate older than the one provided (time1)
@@ -683,7 +676,6 @@ Public Class frmMain
     Private Sub Timer4_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer4.Tick
         Dim th As Thread = Nothing
         Dim latlon As Thread = Nothing
-        Dim th2 As Thread = Nothing
         Try
 
             ' Verwijder oude hexcode
