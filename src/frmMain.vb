@@ -77,9 +77,6 @@ Public Class frmMain
             ' This lets the socket events and the System.Threading.Timer callbacks, which run off
             ' the UI thread, write labels and the tray text directly.
             Control.CheckForIllegalCrossThreadCalls = False
-            Control.CheckForIllegalCrossThreadCalls = False
-            Control.CheckForIllegalCrossThreadCalls = False
-            Control.CheckForIllegalCrossThreadCalls = False
 
             ' A missing setting throws into the outer catch, which only shows a message. The table
             ' columns, _status and _dbl are then never set up, and later handlers run against an
@@ -89,9 +86,6 @@ Public Class frmMain
             End If
             If String.IsNullOrEmpty(My.Settings.xmllog) Then
                 Throw New NullReferenceException("Setting xmllog not valid.")
-            End If
-            If String.IsNullOrEmpty(My.Settings.appname) Then
-                Throw New NullReferenceException("Setting appname not valid.")
             End If
             If String.IsNullOrEmpty(My.Settings.appname) Then
                 Throw New NullReferenceException("Setting appname not valid.")
